@@ -386,16 +386,17 @@ Partial Public Class frmMT2540
                 CntFP.cntsubFP_Disp(5)
                 '必要項目のセット
                 Me.Refresh()
-                ' The CSV dialog opens only when data was fetched. Either way the cursor, message
-                ' and focus are restored below.
+                ' The CSV dialog opens only when data was fetched, and its result message stays.
+                ' Otherwise the message is cleared. Either way the cursor and focus are restored.
                 If fnc対象データ取得() = True Then
 
                     subＣＳＶ書出処理()
 
+                Else
+                    CntFP.mcntFPstrMsg = ""
+                    CntFP.cntsubFP_Disp(5)
                 End If
                 Me.Cursor = Cursors.Default
-                CntFP.mcntFPstrMsg = ""
-                CntFP.cntsubFP_Disp(5)
                 Call subSetFocus_KeyControl()
                 mblnDoubleAction = False
 

@@ -110,7 +110,11 @@ Namespace clsCommDB
                     dlg.InitialDirectory = mstrCSV_Write_Path
                     dlg.FileName = mstrCSV_Write_Name
                     dlg.Filter = mstrCSV_Write_Filter
-                    If dlg.ShowDialog() <> DialogResult.OK Then
+                    Dim ctlFocus As Control = Application.OpenForms(0).ActiveControl
+                    Dim result As DialogResult = dlg.ShowDialog()
+                    ' As on Windows, the focus is back where it was before the caller goes on.
+                    If ctlFocus IsNot Nothing Then ctlFocus.Focus()
+                    If result <> DialogResult.OK Then
                         mintCSV_Write_Status = 2
                         Return False
                     End If
