@@ -38,7 +38,7 @@ Public Class frmMT2540_設定
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+        Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = gstrPGMID & " 設定"
 
         Me.txtCSV_WRITE_PATH.Text = gstrIniCSV_WRITE_PATH

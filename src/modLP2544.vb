@@ -233,22 +233,55 @@ Module modLP2544
     ''' <summary>A month calendar; the day picked goes into the box as yyyy/MM/dd.</summary>
     Public Sub subShowCalendar(ByVal txtDate As TextBox)
         Dim frmCal As New Form
-        Dim calMonth As New MonthCalendar
+        Dim dtmMonth As Date = If(IsDate(txtDate.Text), CDate(txtDate.Text), Today)
+        Dim lblMonth As New Label
+        Dim btnMove() As Button = {New Button, New Button}
+        Dim btnDay(41) As Button
+        Dim subShowMonth As Action = Sub()
+                                         Dim dtmFirst As Date = dtmMonth.AddDays(1 - dtmMonth.Day)
+                                         lblMonth.Text = Format(dtmMonth, "yyyy年MM月")
+                                         For i As Integer = 0 To 41
+                                             btnDay(i).Tag = dtmFirst.AddDays(i - dtmFirst.DayOfWeek)
+                                             btnDay(i).Text = CDate(btnDay(i).Tag).Day.ToString
+                                             btnDay(i).ForeColor = If(CDate(btnDay(i).Tag).Month = dtmMonth.Month, Color.Black, Color.Gray)
+                                         Next
+                                     End Sub
         frmCal.Text = "カレンダー"
         frmCal.FormBorderStyle = FormBorderStyle.FixedDialog
-        frmCal.StartPosition = FormStartPosition.CenterParent
+        frmCal.StartPosition = FormStartPosition.CenterScreen
         frmCal.ShowInTaskbar = False
-        calMonth.MaxSelectionCount = 1
-        If IsDate(txtDate.Text) Then calMonth.SetDate(CDate(txtDate.Text))
-        frmCal.Controls.Add(calMonth)
-        frmCal.ClientSize = calMonth.Size
-        AddHandler calMonth.DateSelected, Sub() frmCal.DialogResult = DialogResult.OK
-        AddHandler calMonth.KeyDown, Sub(sender As Object, e As KeyEventArgs)
-                                         If e.KeyCode = Keys.Enter Then frmCal.DialogResult = DialogResult.OK
-                                         If e.KeyCode = Keys.Escape Then frmCal.DialogResult = DialogResult.Cancel
-                                     End Sub
-        If frmCal.ShowDialog() = DialogResult.OK Then txtDate.Text = Format(calMonth.SelectionStart, "yyyy/MM/dd")
+        frmCal.ClientSize = New Size(7 * 40 + 8, 7 * 32 + 8)
+        frmCal.KeyPreview = True
+        lblMonth.SetBounds(44, 4, 200, 28)
+        lblMonth.TextAlign = ContentAlignment.MiddleCenter
+        frmCal.Controls.Add(lblMonth)
+        For i As Integer = 0 To 1
+            Dim intStep As Integer = i * 2 - 1
+            btnMove(i).SetBounds(4 + i * 240, 4, 40, 28)
+            btnMove(i).Text = If(i = 0, "<", ">")
+            AddHandler btnMove(i).Click, Sub()
+                                             dtmMonth = dtmMonth.AddMonths(intStep)
+                                             subShowMonth()
+                                         End Sub
+            frmCal.Controls.Add(btnMove(i))
+        Next
+        For i As Integer = 0 To 41
+            btnDay(i) = New Button
+            btnDay(i).SetBounds(4 + (i Mod 7) * 40, 36 + (i \ 7) * 32, 40, 32)
+            AddHandler btnDay(i).Click, Sub(sender As Object, e As EventArgs)
+                                            txtDate.Text = Format(CDate(CType(sender, Button).Tag), "yyyy/MM/dd")
+                                            frmCal.DialogResult = DialogResult.OK
+                                        End Sub
+            frmCal.Controls.Add(btnDay(i))
+        Next
+        AddHandler frmCal.KeyDown, Sub(sender As Object, e As KeyEventArgs)
+                                       If e.KeyCode = Keys.Escape Then frmCal.DialogResult = DialogResult.Cancel
+                                   End Sub
+        subShowMonth()
+        frmCal.ActiveControl = btnDay(Array.FindIndex(btnDay, Function(b) CDate(b.Tag) = dtmMonth.Date))
+        frmCal.ShowDialog()
         frmCal.Dispose()
+        txtDate.Focus()
     End Sub
 
     ''' <summary>The user's name from TANTO, or "" when there is none.</summary>

@@ -33,6 +33,11 @@ Namespace NnsTextBox
         Public Property NnsSelAll As Boolean
         Public Property Nnsﾏｲﾅｽ As Boolean
 
+        ' As on Windows, Up and Down go to the box's KeyDown, where the form moves the focus.
+        Protected Overrides Function IsInputKey(ByVal keyData As Keys) As Boolean
+            Return keyData = Keys.Up OrElse keyData = Keys.Down OrElse MyBase.IsInputKey(keyData)
+        End Function
+
         Protected Overrides Sub OnEnter(ByVal e As EventArgs)
             MyBase.OnEnter(e)
             If NnsSelAll Then SelectAll()
@@ -54,6 +59,7 @@ Namespace NnsTextBox
                 Text = Format(CLng(strDigits), NnsFormat)
             Else
                 MsgBox(NnsMsg)
+                Focus()
                 e.Cancel = True
             End If
         End Sub

@@ -17,7 +17,7 @@ fi
 as_pg "$bin/pg_ctl" -D "$data" status >/dev/null 2>&1 ||
     as_pg "$bin/pg_ctl" -D "$data" -l "$data/server.log" -w \
         -o "-p $port -k /tmp -c listen_addresses=127.0.0.1" start >/dev/null
-psql="psql -h 127.0.0.1 -p $port -U $user -v ON_ERROR_STOP=1 -q"
+psql="env PGOPTIONS=-cclient_min_messages=warning psql -h 127.0.0.1 -p $port -U $user -v ON_ERROR_STOP=1 -q"
 $psql -d postgres -tAc "SELECT 1 FROM pg_database WHERE datname = '$name'" | grep -q 1 ||
     $psql -d postgres -c "CREATE DATABASE $name"
 $psql -d "$name" -f src/DB/schema.sql -f stubs/oracle.sql

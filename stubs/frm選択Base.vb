@@ -18,9 +18,10 @@ Public MustInherit Class frm選択Base
         FormBorderStyle = FormBorderStyle.FixedDialog
         MaximizeBox = False
         MinimizeBox = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.CenterScreen
         clbList.SetBounds(10, 10, 390, 420)
         clbList.CheckOnClick = True
+        clbList.Font = New Font(clbList.Font.FontFamily, 14)
         btnOK.SetBounds(210, 440, 90, 30)
         btnOK.Text = "OK"
         btnOK.DialogResult = DialogResult.OK
