@@ -1,13 +1,14 @@
 #!/usr/bin/env bash
 # Stand-in for the Oracle server: starts PostgreSQL on 127.0.0.1 at the port of the initial
-# settings (src/INI/MateConst.xml), with its data in .pgdata, and loads src/DB/schema.sql and
-# the Oracle functions of stubs/oracle.sql. Run as root, the server runs as the postgres user.
+# settings (src/INI/MateConst.xml), with its data in /tmp/lp2544-pgdata-* (one for each
+# checkout), and loads src/DB/schema.sql and the Oracle functions of stubs/oracle.sql. Run as
+# root, the server runs as the postgres user.
 set -e
 cd "$(dirname "$0")/.."
 setting() { sed -n "s:.*<$1>\(.*\)</$1>.*:\1:p" src/INI/MateConst.xml; }
 port=$(setting XmlDB_PORT) user=$(setting XmlDB_USER) name=$(setting XmlDB_NAME)
 bin=$(ls -d /usr/lib/postgresql/*/bin | sort -V | tail -n 1)
-data=$PWD/.pgdata
+data=/tmp/lp2544-pgdata-$(echo "$PWD" | md5sum | cut -c1-8)
 as_pg() { if [ "$(id -u)" = 0 ]; then runuser -u postgres -- "$@"; else "$@"; fi; }
 if [ ! -f "$data/PG_VERSION" ]; then
     mkdir -p "$data"
