@@ -62,6 +62,16 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub AFileThatCannotBeWritten_ShowsMessage20()
+        gobjCommDB.mstrCSV_Write_File_Name = "/nonexistent/LP2544.csv"
+        Dim blnWritten As Boolean = True
+        Dim strSeen As String = Answer(Sub() blnWritten = CBool(CallPrivate(frm, "fncCSV_Write_Head")), Sub(f) f.Close())
+        gobjCommDB.FncGET_MSG(20, 20)
+        Assert.Equal(gobjCommDB.mstrMsg_1, strSeen)
+        Assert.False(blnWritten)
+    End Sub
+
+    <Fact>
     Public Sub F12_TakesThePeriodAsNumbersAndShowsTheCancelOfTheSaveDialog()
         frm.txt売上期間F.Text = "2026/12/01"
         frm.txt売上期間T.Text = "2026/12/05"
