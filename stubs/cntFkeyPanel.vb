@@ -65,7 +65,7 @@ Namespace cntFkeyPanel
                         Dim n As Integer = i + mintRow
                         With mbtnKey(i - 1)
                             .Enabled = mcntFPintF_FUNC(n)
-                            .Text = If(.Enabled, mcntFPstrL_NAME(n) & vbCrLf & mcntFPstrB_NAME(n), "")
+                            .Text = mcntFPstrL_NAME(n) & vbCrLf & mcntFPstrB_NAME(n)
                             .BackColor = If(.Enabled, mcntFPcolBColor(n), SystemColors.Control)
                             .ForeColor = mcntFPcolFColor(n)
                         End With
