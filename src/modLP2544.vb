@@ -230,7 +230,10 @@ Module modLP2544
         Return "(なし)"
     End Function
 
-    ''' <summary>A month calendar; the day picked goes into the box as yyyy/MM/dd.</summary>
+    ''' <summary>
+    ''' A month of day buttons (Mono's MonthCalendar draws no day numbers under the Japanese
+    ''' locale); the day picked goes into the box as yyyy/MM/dd.
+    ''' </summary>
     Public Sub subShowCalendar(ByVal txtDate As TextBox)
         Dim frmCal As New Form
         Dim dtmMonth As Date = If(IsDate(txtDate.Text), CDate(txtDate.Text), Today)
