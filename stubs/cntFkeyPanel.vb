@@ -80,14 +80,19 @@ Namespace cntFkeyPanel
             End Select
         End Sub
 
-        ''' <summary>A key from the keyboard; it reaches the form only when enabled.</summary>
+        ''' <summary>A key from the keyboard works as a click on its button: it reaches the form only
+        ''' when enabled and when the fields' exit checks, run as for a click, let the focus go.</summary>
         Public Sub cntFkey_Down_Chk(ByVal intKey As Integer)
             If intKey <= 12 Then intKey += mintRow
-            If mcntFPintF_FUNC(intKey) Then RaiseEvent cntFkey_Down(intKey)
+            If Not mcntFPintF_FUNC(intKey) Then Exit Sub
+            RaiseEvent cntFkey_Mouse(True, intKey)
+            If FindForm().ValidateChildren() Then RaiseEvent cntFkey_Down(intKey)
+            RaiseEvent cntFkey_Mouse(False, intKey)
         End Sub
 
         Private Sub btn_Click(ByVal sender As Object, ByVal e As EventArgs)
-            cntFkey_Down_Chk(CInt(CType(sender, Button).Tag))
+            Dim intKey As Integer = CInt(CType(sender, Button).Tag) + mintRow
+            If mcntFPintF_FUNC(intKey) Then RaiseEvent cntFkey_Down(intKey)
         End Sub
 
         Private Sub btn_MouseEnter(ByVal sender As Object, ByVal e As EventArgs)

@@ -22,6 +22,15 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub Keys_F12OnTheKeyboardChecksAWrongDateLeftInTheBoxFirstAndExportsNothing()
+        frm.txt売上期間F.Focus()
+        frm.txt売上期間F.Text = "2026/13/40"
+        Assert.Equal("入力の日付が正しくありません", Answer(Sub() CallPrivate(frm, "frmMT2540_KeyDown", frm, New KeyEventArgs(Keys.F12)), Sub(f) f.Close()))
+        Assert.Same(frm.txt売上期間F, frm.ActiveControl)
+        Assert.Equal(0, gudt検索条件.int売上期間F)
+    End Sub
+
+    <Fact>
     Public Sub Keys_ADisabledKeyDoesNotReachTheScreen()
         frm.CntFP.mcntFPintF_FUNC(12) = False
         Assert.Null(Answer(Sub() frm.CntFP.cntFkey_Down_Chk(12), Sub(f) f.Close()))
