@@ -352,6 +352,7 @@ Partial Public Class frmMT2540
             Case 4, 10, 18, 20, 28
                 If gudt項目Data(1).mintFlag = 1 Then
                 End If
+                intChk = 1
             Case Else
                 With frmTo
                     .mblnInCond1_Flag = False
@@ -362,8 +363,7 @@ Partial Public Class frmMT2540
                 intChk = 1
         End Select
 
-        ' Only function codes that reach Case Else set intChk, so only those open the lookup
-        ' dialog.
+        ' Both branches set intChk, so every function code opens the lookup dialog.
         If intChk = 1 Then
             With frmTo
                 .mblnInCond2_Flag = False
