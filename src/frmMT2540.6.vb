@@ -379,7 +379,7 @@ Partial Public Class frmMT2540
 
         '****************************************************************************************
         gobjCommDB.psbログ出力("SQL, " & strSQL)
-        ' A failed execute is logged and returns False. No message box is shown on this path.
+        ' A failed execute is logged with its reason, shown in a message box and returns False.
         Try
             With cmdMaster
                 .CommandType = CommandType.Text
@@ -388,7 +388,8 @@ Partial Public Class frmMT2540
             End With
             drMaster = cmdMaster.ExecuteReader
         Catch ex
-            gobjCommDB.psbログ出力ERR(gstrPGMID, ",データ検索SQL 異常終了", Nothing)
+            gobjCommDB.psbログ出力ERR(gstrPGMID, ",データ検索SQL 異常終了", ex)
+            MessageBox.Show("データ検索SQL 異常終了" & vbCrLf & ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
