@@ -407,6 +407,7 @@ Partial Public Class frmMT2540
                 ' The dialog is modal, so the function panel and focus are restored only after it
                 ' closes.
                 fn設定.ShowDialog()
+                fn設定.Dispose()
                 fn設定 = Nothing
 
                 ' ファンクションキー初期化

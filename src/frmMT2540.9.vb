@@ -168,6 +168,7 @@ Partial Public Class frmMT2540
 
 
             End With
+            objFrm品番選択.Dispose()
         End If
 
     End Sub
