@@ -473,7 +473,7 @@ Partial Public Class frmMT2540
     ''' blnFkeyUse must have room for index 24. Slot 0 is not copied.
     ''' </summary>
     Private Sub subInit_FuncPanel(ByRef blnFkeyUse() As Boolean)
-        Dim lngWk As Integer
+        Dim intCNT As Integer
 
         With CntFP
             .mcntFP_Init()
@@ -556,8 +556,8 @@ Partial Public Class frmMT2540
             .mcntFPcolBColor(17) = Color.LightGray
             .mcntFPcolFColor(17) = Color.Black
 
-            For lngWk = 1 To 24
-                blnFkeyUse(lngWk) = .mcntFPintF_FUNC(lngWk)
+            For intCNT = 1 To 24
+                blnFkeyUse(intCNT) = .mcntFPintF_FUNC(intCNT)
             Next
 
         End With

@@ -82,7 +82,7 @@ Partial Public Class frmMT2540
         Dim mstrHinban As String           '品番
         ' Holds the JAN of the current item. It is only set and compared when grouping by item
         ' code.
-        Dim mintBLastRBt As Long          'JAN
+        Dim lngBLastJAN As Long          'JAN
         Dim intBLastSDATE As Integer            '最終売上日(前行)
         Dim blnTitle As Boolean         'タイトル未出力
         Dim mintDailyCnt As Integer    '日数
@@ -97,7 +97,7 @@ Partial Public Class frmMT2540
         '-- 品番 JAN単位クリア
         mintRowCnt = 0
         mstrHinban = ""
-        mintBLastRBt = 0
+        lngBLastJAN = 0
         intBLastSDATE = 0
         blnTitle = False
 
@@ -139,7 +139,7 @@ Partial Public Class frmMT2540
                 If mintRowCnt = 0 Then
                     mstrHinban = drSelect("HINBAN")
                     If gudt検索条件.bln商品コード単位 Then
-                        mintBLastRBt = drSelect("JAN")
+                        lngBLastJAN = drSelect("JAN")
                     End If
                     intBLastSDATE = drSelect("S_DATE")
                     strWk = ""
@@ -151,7 +151,7 @@ Partial Public Class frmMT2540
                     ' on), then by S_DATE. A new S_DATE starts the next day column and restarts
                     ' the store count at 1.
                     If gudt検索条件.bln商品コード単位 Then
-                        If CStr(drSelect("HINBAN")) = mstrHinban And CLng(drSelect("JAN")) = mintBLastRBt Then
+                        If CStr(drSelect("HINBAN")) = mstrHinban And CLng(drSelect("JAN")) = lngBLastJAN Then
                             If CInt(drSelect("S_DATE")) <> intBLastSDATE Then
                                 intBLastSDATE = drSelect("S_DATE")
                                 mintDailyCnt = mintDailyCnt + 1
@@ -173,7 +173,7 @@ Partial Public Class frmMT2540
                             ReDim mudtTenpo(0)
                             mudtAllTenpo = Nothing
                             mstrHinban = drSelect("HINBAN")
-                            mintBLastRBt = drSelect("JAN")
+                            lngBLastJAN = drSelect("JAN")
                             intBLastSDATE = drSelect("S_DATE")
                             mintDailyCnt = 1
                             mintTenpoCnt = 1

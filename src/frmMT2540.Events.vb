@@ -418,7 +418,7 @@ Partial Public Class frmMT2540
 
     End Sub
 
-    Private Sub HeddaControl_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HeaderControl_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
         txt売上期間T.GotFocus, txt売上期間F.GotFocus, btn選択_品番.GotFocus, btn選択_店舗.GotFocus
 
         ' One-shot flag: the current guide message is kept once, and the flag is cleared so the
@@ -434,7 +434,7 @@ Partial Public Class frmMT2540
 
     End Sub
 
-    Private Sub HeddaControl_GotFocus_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
+    Private Sub HeaderControl_GotFocus_3(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles _
     rbn_商品コード.GotFocus, rbn_品番.GotFocus
 
         If gblnFlgGuidMsg残す = True Then

@@ -97,8 +97,8 @@ Partial Public Class frmMT2540
         '********************************************************************************
         '機能：品番自由選択ボタン処理
         '********************************************************************************
-        Dim strBumon_CD As String
-        Dim strBumon_NM As String
+        Dim strHinban_CD As String
+        Dim strHinban_NM As String
         Dim intCount As Integer
 
         '2009/05/14 サイズがグルーピングされる場合追加
@@ -134,29 +134,29 @@ Partial Public Class frmMT2540
 
                 If .mblnOutFlag = True Then
                     'OKクリックの場合
-                    strBumon_CD = ""
-                    strBumon_NM = ""
+                    strHinban_CD = ""
+                    strHinban_NM = ""
                     ' Count and lists are rebuilt only on OK, so Cancel keeps the previous
                     ' selection.
                     gudt検索条件.intHinban_Sel = 0
 
                     For intCount = 0 To .mintBumon_Max - 1
                         If .mudtBUMON_SET(intCount).blnBSEL = True Then
-                            If strBumon_CD <> "" Then
-                                strBumon_CD = strBumon_CD & ","
-                                strBumon_NM = strBumon_NM & ","
+                            If strHinban_CD <> "" Then
+                                strHinban_CD = strHinban_CD & ","
+                                strHinban_NM = strHinban_NM & ","
                             End If
                             ' Codes are uppercased, quoted and comma joined, for example
                             ' 'A1','B2'. Names are joined unquoted. With nothing selected, both
                             ' are empty and the count is 0.
-                            strBumon_CD = strBumon_CD & "'" & .mudtBUMON_SET(intCount).strCd.ToUpper & "'"
-                            strBumon_NM = strBumon_NM & .mudtBUMON_SET(intCount).strBNM.Trim
+                            strHinban_CD = strHinban_CD & "'" & .mudtBUMON_SET(intCount).strCd.ToUpper & "'"
+                            strHinban_NM = strHinban_NM & .mudtBUMON_SET(intCount).strBNM.Trim
                             gudt検索条件.intHinban_Sel = gudt検索条件.intHinban_Sel + 1
                         End If
                     Next intCount
 
-                    gudt検索条件.strHINBAN_CD = strBumon_CD
-                    gudt検索条件.strHINBAN_NM = strBumon_NM
+                    gudt検索条件.strHINBAN_CD = strHinban_CD
+                    gudt検索条件.strHINBAN_NM = strHinban_NM
                     ' The arrays and sizes are stored back, so the next call opens with the same
                     ' ticks.
                     gudt検索条件.intHinban_Max = .mintBumon_Max

@@ -105,7 +105,7 @@ Module modLP2544
     End Structure
 
     Public Structure udtCommandData_Def
-        Dim mstrConnand As String
+        Dim mstrCommand As String
     End Structure
 
     ''' <summary>The search conditions of the screen.</summary>
