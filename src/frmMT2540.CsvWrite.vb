@@ -75,7 +75,6 @@ Partial Public Class frmMT2540
 
     Private Function fncCSV_Write_Item() As Boolean
         Dim strWk As String
-        Dim intCntI As Integer           '添字
         Dim intCntR As Integer           '行数
         Dim intCntC As Integer           '桁数
         Dim mintRowCnt As Integer          '商品数

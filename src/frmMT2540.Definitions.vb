@@ -7,14 +7,13 @@ Partial Public Class frmMT2540
     'Windows フォーム デザイナで必要です。
 
     ''' <summary>
-    ''' Copies one check box group definition into slot intI. Field 0 is never read. Fields 1 to 6
+    ''' Copies one check box group definition into slot i. Field 0 is never read. Fields 1 to 6
     ''' hold the flag, group caption, position and size. Eight boxes follow with four fields each
     ''' (flag, X, Y, caption), so box n starts at field 4n+3; box 8, for example, uses fields 35 to
     ''' 38. The array needs at least 39 elements, or an IndexOutOfRangeException is raised. CInt and
     ''' CBool throw on text they cannot convert.
     ''' </summary>
-    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudtチェックボックス項目Data(i).mintFlag = CInt(strData(1))
         gudtチェックボックス項目Data(i).mstrGbxNm = strData(2)
@@ -61,8 +60,7 @@ Partial Public Class frmMT2540
     ''' Same field layout as the check box groups, including the chkNm member names, but stored in
     ''' the radio button array.
     ''' </summary>
-    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudtラジオボックス項目Data(i).mintFlag = CInt(strData(1))
         gudtラジオボックス項目Data(i).mstrGbxNm = strData(2)
@@ -105,11 +103,10 @@ Partial Public Class frmMT2540
     End Sub
 
     ''' <summary>
-    ''' Copies one input item definition into slot intI. Fields 1 to 18 are read and field 0 is
+    ''' Copies one input item definition into slot i. Fields 1 to 18 are read and field 0 is
     ''' ignored, so the array needs at least 19 elements.
     ''' </summary>
-    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim i As Integer = intI
+    Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal i As Integer)
 
         gudt項目Data(i).mstrName = strData(1)
         gudt項目Data(i).mintFlag = CInt(strData(2))
@@ -132,7 +129,7 @@ Partial Public Class frmMT2540
         ' Only item 16 keeps its initial range as text, with just the upper bound trimmed. Every
         ' other item parses both bounds as Long, so non-numeric text in fields 13 or 14 throws
         ' there.
-        If intI = 16 Then
+        If i = 16 Then
             gudt項目Data(i).mstrInitFrom = strData(13)
             gudt項目Data(i).mstrInitTo = strData(14).Trim
         Else

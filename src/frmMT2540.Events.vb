@@ -484,9 +484,7 @@ Partial Public Class frmMT2540
                         btn選択_品番.Click, btn選択_店舗.Click
 
         ' sender に応じて、店舗選択、品番選択を呼び出す
-        Dim strIndex As Integer = CInt(sender.Tag)
-
-        Select Case strIndex
+        Select Case CInt(sender.Tag)
 
             Case 1 ' 店舗
                 Call Sub店舗自由選択()
