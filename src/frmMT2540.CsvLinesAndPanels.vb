@@ -282,7 +282,7 @@ Partial Public Class frmMT2540
             End With
         Next
         ' Arithmetic binds tighter than &, so the difference is computed as a number before it is
-        ' joined to the comma; the same holds for the sums at 214, 235 and 256.
+        ' joined to the comma; the same holds for the 仕入数 sums of the rows above.
         strOUT &= "," & mudtAllTenpoTateKei.decURI_D_URKEI - mudtAllTenpoTateKei.decURI_D_DKEI
         strOUT &= "," & mudtAllTenpoTateKei.decURI_URKEI - mudtAllTenpoTateKei.decURI_DKEI
         gobjCommDB.pfcCSV_Write_Item(gstrPGMID, True, strOUT)
